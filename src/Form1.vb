@@ -1,0 +1,3 @@
+Public Class Form1
+    Public Debug As Boolean = My.Application.CommandLineArgs.Contains("/debug")
+End Class

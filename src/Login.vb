@@ -13,7 +13,7 @@ Public Class Login
 
 
         If CheckBox1.Checked Then
-            str = UserBox.Text & vbCrLf & PassBox.Text
+            str = UserBox.Text & vbCrLf & Convert.ToBase64String(Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(PassBox.Text), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
         Else
             str = UserBox.Text
         End If
@@ -27,7 +27,7 @@ Public Class Login
         Try
             Dim str() As String = IO.File.ReadAllLines(SavePath & "config.dat")
             UserBox.Text = str(0)
-            PassBox.Text = str(1)
+            PassBox.Text = System.Text.Encoding.UTF8.GetString(Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(str(1)), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser))
             CheckBox1.Checked = True
         Catch ex As Exception
             CheckBox1.Checked = False
@@ -70,7 +70,7 @@ Public Class Login
                 User = UserBox.Text
                 Functions.Key = Rxx.Content
                 Guest = False
-                Me.Visible = False
+                Me.Invoke(Sub() Me.Visible = False)
             Else
                 MsgBox(Rxx.Content) '调试用
 
@@ -95,7 +95,7 @@ Public Class Login
                 User = UserBox.Text
                 Functions.Key = Rxx.Content
                 Guest = False
-                Me.Visible = False
+                Me.Invoke(Sub() Me.Visible = False)
             ElseIf Rxx.Content = "密码错误" Then
                 MsgBox("此用户名已注册")
             Else
@@ -124,7 +124,7 @@ Public Class Login
                 Functions.Key = Rxx.Content
                 User = "未登录用户"
                 Guest = True
-                Me.Visible = False
+                Me.Invoke(Sub() Me.Visible = False)
             Else
                 MsgBox(Rxx.Content) '调试用
 

@@ -6,6 +6,7 @@ Public Class LoginTests
     ReadOnly Home As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
     ReadOnly Config As String = IO.Path.Combine(Home, "appdata/local/strongman/config.dat")
     Dim Main As Form1
+    Dim Hidden As Boolean
 
     Shared Function StartServer() As Net.Sockets.TcpListener
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -29,17 +30,20 @@ Public Class LoginTests
         WaitFor(Function() Application.OpenForms.OfType(Of Form1).Any(Function(f) f.Visible))
         Main = Application.OpenForms.OfType(Of Form1).First()
         Main.Invoke(Sub() Assert.Contains(Main.Login1, Main.Controls.Cast(Of Control)))
-        Return Main.Login1
+        Dim login As Login = Main.Login1
+        Hidden = False
+        AddHandler login.VisibleChanged, Sub() Hidden = Not login.Visible AndAlso Not login.InvokeRequired
+        Return login
     End Function
 
-    '像用户那样填写并按下按钮，等登录面板隐藏（MsgBox 弹出时超时失败而不挂起）
+    '像用户那样填写并按下按钮，等登录面板在界面线程上隐藏（MsgBox 弹出时超时失败而不挂起）
     Sub Press(ByVal login As Login, ByVal button As Button, ByVal email As String, ByVal password As String)
         Main.Invoke(Sub()
                         login.UserBox.Text = email
                         login.PassBox.Text = password
                         button.PerformClick()
                     End Sub)
-        WaitFor(Function() Not login.Visible)
+        WaitFor(Function() Hidden)
     End Sub
 
     Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
@@ -48,6 +52,15 @@ Public Class LoginTests
             Threading.Thread.Sleep(50)
         Loop
         Assert.True(condition())
+    End Sub
+
+    '勾选记住密码登录一次后关闭程序
+    Sub LogInRemembered(ByVal email As String, ByVal password As String)
+        Dim login As Login = Start()
+        Main.Invoke(Sub() login.CheckBox1.Checked = True)
+        Press(login, login.Button1, email, password)
+        Main.Invoke(Sub() Main.Close())
+        Functions.Email = ""
     End Sub
 
     Sub Dispose() Implements IDisposable.Dispose
@@ -63,8 +76,7 @@ Public Class LoginTests
                         Assert.False(login.CheckBox1.Checked)
                         Main.Close()
                     End Sub)
-        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Config))
-        IO.File.WriteAllLines(Config, {"me@site.com", "secret"})
+        LogInRemembered("me@site.com", "secret")
         login = Start()
         Main.Invoke(Sub()
                         Assert.Equal("me@site.com", login.UserBox.Text)
@@ -81,7 +93,9 @@ Public Class LoginTests
         Press(login, login.Button1, "me@site.com", "secret")
         Assert.Equal({"me@site.com", "me@site.com", False}, {Functions.Email, login.User, login.Guest})
         Assert.Equal(16, Functions.Key.Length)
-        Assert.Equal(If(remember, {"me@site.com", "secret"}, {"me@site.com"}), IO.File.ReadAllLines(Config))
+        Assert.Equal(If(remember, 2, 1), IO.File.ReadAllLines(Config).Length)
+        Assert.Equal("me@site.com", IO.File.ReadAllLines(Config)(0))
+        Assert.DoesNotContain("secret", IO.File.ReadAllText(Config))
     End Sub
 
     <Fact>
@@ -96,7 +110,7 @@ Public Class LoginTests
     Sub GuestUseLogsInWithMachineAccount()
         Dim login As Login = Start()
         Main.Invoke(Sub() login.Button3.PerformClick())
-        WaitFor(Function() Not login.Visible)
+        WaitFor(Function() Hidden)
         Dim mac As String = Net.NetworkInformation.NetworkInterface.GetAllNetworkInterfaces()(0).GetPhysicalAddress().ToString()
         Assert.Equal(mac & Strings.Right(Environment.MachineName, 10) & "@qq.com", Functions.Email)
         Assert.Equal({"未登录用户", True}, {login.User, login.Guest})
@@ -106,8 +120,7 @@ Public Class LoginTests
 
     <Fact>
     Sub DebugStartLogsInRememberedAccount()
-        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Config))
-        IO.File.WriteAllLines(Config, {"old@site.com", "secret"})
+        LogInRemembered("old@site.com", "secret")
         Dim login As Login = Start("/debug")
         WaitFor(Function() Not login.Visible)
         Assert.Equal({"old@site.com", "old@site.com"}, {Functions.Email, login.User})

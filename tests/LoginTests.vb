@@ -87,15 +87,15 @@ Public Class LoginTests
 
     <Theory, InlineData(True), InlineData(False)>
     Sub LoginLogsInAndRemembersPassword(ByVal remember As Boolean)
-        LoginServer.Answer("?c=user&a=ajaxLogin", "email=me%40site.com&password=secret")
         Dim login As Login = Start()
         Main.Invoke(Sub() login.CheckBox1.Checked = remember)
         Press(login, login.Button1, "me@site.com", "secret")
         Assert.Equal({"me@site.com", "me@site.com", False}, {Functions.Email, login.User, login.Guest})
         Assert.Equal(16, Functions.Key.Length)
-        Assert.Equal(If(remember, 2, 1), IO.File.ReadAllLines(Config).Length)
-        Assert.Equal("me@site.com", IO.File.ReadAllLines(Config)(0))
-        Assert.DoesNotContain("secret", IO.File.ReadAllText(Config))
+        Dim lines() As String = IO.File.ReadAllLines(Config)
+        Assert.Equal(If(remember, 2, 1), lines.Length)
+        Assert.Equal("me@site.com", lines(0))
+        Assert.DoesNotContain("secret", String.Join(vbLf, lines))
     End Sub
 
     <Fact>

@@ -55,24 +55,24 @@ Public Class Login
     End Function
 
     Private Sub UserLogin_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UserLogin.DoWork
-        Dim Rxx As New WebModule.WebReqInfo
-        Rxx.Url = "http://shorturl.example?c=user&a=ajaxLogin"
-        Rxx.PostData = "&email=" & Web.HttpUtility.UrlEncode(UserBox.Text) & "&password=" & Web.HttpUtility.UrlEncode(PassBox.Text)
+        Dim Req As New WebModule.WebReqInfo
+        Req.Url = "http://shorturl.example?c=user&a=ajaxLogin"
+        Req.PostData = "&email=" & Web.HttpUtility.UrlEncode(UserBox.Text) & "&password=" & Web.HttpUtility.UrlEncode(PassBox.Text)
         Try
-            Rxx = WebModule.WebReq(Rxx)
+            Req = WebModule.WebReq(Req)
         Catch ex As Exception
             MsgBox("网络异常，请稍后再登陆")
             Exit Sub
         End Try
-        If Rxx.Content <> "" Then
-            If Rxx.Content.Length = 16 Then
+        If Req.Content <> "" Then
+            If Req.Content.Length = 16 Then
                 Functions.Email = UserBox.Text
                 User = UserBox.Text
-                Functions.Key = Rxx.Content
+                Functions.Key = Req.Content
                 Guest = False
                 Me.Invoke(Sub() Me.Visible = False)
             Else
-                MsgBox(Rxx.Content) '调试用
+                MsgBox(Req.Content) '调试用
 
             End If
         End If
@@ -80,26 +80,26 @@ Public Class Login
     End Sub
 
     Private Sub UserReg_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles UserReg.DoWork
-        Dim Rxx As New WebModule.WebReqInfo
-        Rxx.Url = "http://shorturl.example?c=user&a=ajaxLogin"
-        Rxx.PostData = "&email=" & Web.HttpUtility.UrlEncode(UserBox.Text) & "&password=" & Web.HttpUtility.UrlEncode(PassBox.Text)
+        Dim Req As New WebModule.WebReqInfo
+        Req.Url = "http://shorturl.example?c=user&a=ajaxLogin"
+        Req.PostData = "&email=" & Web.HttpUtility.UrlEncode(UserBox.Text) & "&password=" & Web.HttpUtility.UrlEncode(PassBox.Text)
         Try
-            Rxx = WebModule.WebReq(Rxx)
+            Req = WebModule.WebReq(Req)
         Catch ex As Exception
             MsgBox("网络异常，请稍后再登陆")
             Exit Sub
         End Try
-        If Rxx.Content <> "" Then
-            If Rxx.Content.Length = 16 Then
+        If Req.Content <> "" Then
+            If Req.Content.Length = 16 Then
                 Functions.Email = UserBox.Text
                 User = UserBox.Text
-                Functions.Key = Rxx.Content
+                Functions.Key = Req.Content
                 Guest = False
                 Me.Invoke(Sub() Me.Visible = False)
-            ElseIf Rxx.Content = "密码错误" Then
+            ElseIf Req.Content = "密码错误" Then
                 MsgBox("此用户名已注册")
             Else
-                MsgBox(Rxx.Content) '调试用
+                MsgBox(Req.Content) '调试用
 
             End If
         End If
@@ -109,24 +109,24 @@ Public Class Login
         Dim info() As NetworkInterface = NetworkInterface.GetAllNetworkInterfaces
         Dim Email As String = info(0).GetPhysicalAddress().ToString & Strings.Right(Environment.MachineName, 10) & "@qq.com"
         Dim Pass As String = Strings.Left(Functions.MD5(info(0).GetPhysicalAddress().ToString & Environment.MachineName & "pass"), 8)
-        Dim Rxx As New WebModule.WebReqInfo
-        Rxx.Url = "http://shorturl.example?c=user&a=ajaxLogin&guest=1&"
-        Rxx.PostData = "&email=" & Web.HttpUtility.UrlEncode(Email) & "&password=" & Web.HttpUtility.UrlEncode(Pass)
+        Dim Req As New WebModule.WebReqInfo
+        Req.Url = "http://shorturl.example?c=user&a=ajaxLogin&guest=1&"
+        Req.PostData = "&email=" & Web.HttpUtility.UrlEncode(Email) & "&password=" & Web.HttpUtility.UrlEncode(Pass)
         Try
-            Rxx = WebModule.WebReq(Rxx)
+            Req = WebModule.WebReq(Req)
         Catch ex As Exception
             MsgBox("网络异常，请稍后再登陆")
             Exit Sub
         End Try
-        If Rxx.Content <> "" Then
-            If Rxx.Content.Length = 16 Then
+        If Req.Content <> "" Then
+            If Req.Content.Length = 16 Then
                 Functions.Email = Email
-                Functions.Key = Rxx.Content
+                Functions.Key = Req.Content
                 User = "未登录用户"
                 Guest = True
                 Me.Invoke(Sub() Me.Visible = False)
             Else
-                MsgBox(Rxx.Content) '调试用
+                MsgBox(Req.Content) '调试用
 
             End If
         End If
